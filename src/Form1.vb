@@ -506,7 +506,7 @@ Public Class Form1
                 ' point is the end of the track minus that offset. For example, the tail bytes F1
                 ' FF F0 invert to 00 0F, plus 1 gives 16, so LoopAdrs = next track start - 16. The
                 ' last track is measured against the dummy entry.
-                FuncGetInfo.LoopAdrs(j) = FuncGetInfo.StartAdrs(j + 1) - FuncByte2Word(FuncRevBit(MDXBin(FuncGetInfo.StartAdrs(j + 1) - 2)), FuncRevBit(MDXBin(FuncGetInfo.StartAdrs(j + 1) - 1)) + 1)
+                FuncGetInfo.LoopAdrs(j) = FuncGetInfo.StartAdrs(j + 1) - FuncByte2Word(FuncRevBit(MDXBin(FuncGetInfo.StartAdrs(j + 1) - 2)), FuncRevBit(MDXBin(FuncGetInfo.StartAdrs(j + 1) - 1))) - 1
             End If
         Next
 
