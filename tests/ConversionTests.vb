@@ -29,7 +29,7 @@ Public Class ConversionTests
     <InlineData(5, ";AF, OP, WF, SY, SP, PMD, AMD, PMS, AMS, PAN, NOI", " 58, 15,  0,  0,  0,  0,  0,  0,  0,  0,  0,", False)>
     Public Sub LaysOutTheVoicesPerVoiceMode(ByVal mode As Integer, ByVal header As String, ByVal values As String, ByVal after As Boolean)
         Dim algorithm As String = header & vbCrLf & values & vbCrLf
-        Form.ComboBox1.SelectedItem = CStr(mode)
+        MainForm.ComboBox1.SelectedItem = CStr(mode)
 
         Dim mml As String = Convert(Mdx.NineTracks(Mdx.TrackA))
 
@@ -39,10 +39,10 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub WritesTheOptionalHeadersInOrder()
-        Form.CheckBox2.Checked = True
-        Form.CheckBox4.Checked = True
-        Form.CheckBox5.Checked = True
-        Form.CheckBox7.Checked = True
+        MainForm.CheckBox2.Checked = True
+        MainForm.CheckBox4.Checked = True
+        MainForm.CheckBox5.Checked = True
+        MainForm.CheckBox7.Checked = True
 
         Dim mml As String = Convert(Mdx.NineTracks(Mdx.TrackA))
 
@@ -56,14 +56,14 @@ Public Class ConversionTests
     <InlineData(3, "A t87@1v10Q0q8o4c4r4(c4)d4L[2o4e4>c4]")>
     <InlineData(5, "A T87@1V10q0Q8O4C4R4C4&D4l[2O4E4>C4]")>
     Public Sub AppliesTheTrackOptions(ByVal number As Integer, ByVal line As String)
-        CType(Form.TabPage2.Controls("CheckBox" & number), CheckBox).Checked = True
+        CType(MainForm.TabPage2.Controls("CheckBox" & number), CheckBox).Checked = True
 
         Assert.Equal(line, TrackLines(Convert(Mdx.NineTracks(Mdx.TrackA)), "A "))
     End Sub
 
     <Fact>
     Public Sub WritesTheBraceFormWithTracksPastHCommentedOut()
-        Form.CheckBox6.Checked = True
+        MainForm.CheckBox6.Checked = True
 
         Dim mml As String = Convert(Mdx.NineTracks(Mdx.TrackA))
 
@@ -107,7 +107,7 @@ Public Class ConversionTests
         Convert(Mdx.NineTracks(Mdx.TrackA))
         Assert.Equal("before", Clipboard.GetText())
 
-        Form.CheckBox8.Checked = True
+        MainForm.CheckBox8.Checked = True
         Dim mml As String = Convert(Mdx.NineTracks(Mdx.TrackB))
 
         Assert.Equal(mml, Clipboard.GetText())

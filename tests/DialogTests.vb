@@ -24,7 +24,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub ShowsTheVersionAndClosesWithOk()
-        Dim about As MX2NRT.Dialog1 = Assert.IsType(Of MX2NRT.Dialog1)(Accept(Form.AboutToolStripMenuItem))
+        Dim about As MX2NRT.Dialog1 = Assert.IsType(Of MX2NRT.Dialog1)(Accept(MainForm.AboutToolStripMenuItem))
         Assert.Contains("MX2NRT", about.Label1.Text)
         Assert.Contains("20090427", about.Label1.Text)
         Assert.True(about.IsDisposed)
@@ -32,11 +32,11 @@ Public Class DialogTests
 
     <Fact>
     Public Sub KeepsTheChosenFontAndColours()
-        Form.TextBox1.Font = New Drawing.Font(Drawing.FontFamily.GenericMonospace, 10)
-        Form.TextBox1.ForeColor = Drawing.Color.Navy
-        Form.TextBox1.BackColor = Drawing.Color.Khaki
-        Accept(Form.FontToolStripMenuItem)
-        Accept(Form.BackColorToolStripMenuItem)
+        MainForm.TextBox1.Font = New Drawing.Font(Drawing.FontFamily.GenericMonospace, 10)
+        MainForm.TextBox1.ForeColor = Drawing.Color.Navy
+        MainForm.TextBox1.BackColor = Drawing.Color.Khaki
+        Accept(MainForm.FontToolStripMenuItem)
+        Accept(MainForm.BackColorToolStripMenuItem)
         Dim settings = Global.MX2NRT.My.MySettings.Default
         Assert.Equal(Drawing.FontFamily.GenericMonospace.Name, settings.FontStyle.Name)
         Assert.Equal(10, settings.FontStyle.Size)

@@ -8,28 +8,28 @@ Imports System.Reflection
 Public MustInherit Class FormHost
     Implements IDisposable
 
-    Protected ReadOnly Form As MX2NRT.Form1
-    Protected ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+    Protected ReadOnly MainForm As MX2NRT.Form1
+    Protected ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
 
     Protected Sub New()
-        IO.Directory.CreateDirectory(Dir)
+        IO.Directory.CreateDirectory(Folder)
         Global.MX2NRT.My.MySettings.Default.Reload()
-        Form = New MX2NRT.Form1()
-        Form.Show()
+        MainForm = New MX2NRT.Form1()
+        MainForm.Show()
     End Sub
 
     Protected Function WriteFile(ByVal data As Byte(), Optional ByVal name As String = "song.mdx") As String
-        Dim path As String = IO.Path.Combine(Dir, name)
+        Dim path As String = IO.Path.Combine(Folder, name)
         IO.File.WriteAllBytes(path, data)
         Return path
     End Function
 
     Protected Function Convert(ByVal data As Byte()) As String
         Dim path As String = WriteFile(data)
-        Dim ok As Boolean = GetType(MX2NRT.Form1).GetMethod("Convert", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Form, New Object() {path})
+        Dim ok As Boolean = GetType(MX2NRT.Form1).GetMethod("Convert", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(MainForm, New Object() {path})
         Assert.True(ok)
-        Assert.Equal(path, Form.ToolStripStatusLabel1.Text)
-        Return Form.TextBox1.Text
+        Assert.Equal(path, MainForm.ToolStripStatusLabel1.Text)
+        Return MainForm.TextBox1.Text
     End Function
 
     ''' <summary>
@@ -42,9 +42,9 @@ Public MustInherit Class FormHost
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Form.Dispose()
+        MainForm.Dispose()
         Global.MX2NRT.My.MySettings.Default.Reload()
-        IO.Directory.Delete(Dir, True)
+        IO.Directory.Delete(Folder, True)
     End Sub
 
 End Class

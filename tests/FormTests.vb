@@ -9,16 +9,16 @@ Public Class FormTests
 
     <Fact>
     Public Sub KeepsTheOptionsAndVoiceModeAfterExit()
-        Assert.Equal("MX2NRT - 20090427", Form.Text)
-        Assert.NotNull(Form.Icon)
-        Form.CheckBox1.Checked = True
-        Form.CheckBox6.Checked = True
-        Form.CheckBox8.Checked = True
-        Form.ComboBox1.SelectedItem = "4"
+        Assert.Equal("MX2NRT - 20090427", MainForm.Text)
+        Assert.NotNull(MainForm.Icon)
+        MainForm.CheckBox1.Checked = True
+        MainForm.CheckBox6.Checked = True
+        MainForm.CheckBox8.Checked = True
+        MainForm.ComboBox1.SelectedItem = "4"
 
-        Form.ExitToolStripMenuItem.PerformClick()
+        MainForm.ExitToolStripMenuItem.PerformClick()
 
-        Assert.True(Form.IsDisposed)
+        Assert.True(MainForm.IsDisposed)
         Dim settings = Global.MX2NRT.My.MySettings.Default
         Assert.True(settings.UseSeparator And settings.MultiLine And settings.AutoCopy)
         Assert.False(settings.OctaveRev Or settings.UseLegato Or settings.UseVHeader Or settings.CapitalRev Or settings.DetuneExp)
@@ -54,56 +54,56 @@ Public Class FormTests
         Dim data As New DataObject(DataFormats.FileDrop, New String() {WriteFile(Mdx.NineTracks(Mdx.TrackB), "b.mdx"), WriteFile(Mdx.NineTracks(Mdx.TrackA), "a.mdx")})
         Dim e As New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
 
-        Raise(Form.TextBox1, "OnDragEnter", e)
-        Raise(Form.TextBox1, "OnDragDrop", e)
+        Raise(MainForm.TextBox1, "OnDragEnter", e)
+        Raise(MainForm.TextBox1, "OnDragDrop", e)
 
         Assert.Equal(DragDropEffects.Copy, e.Effect)
-        Assert.EndsWith("b.mdx", Form.ToolStripStatusLabel1.Text)
-        Assert.Contains(vbCrLf & "A @2o3c8>>>c2" & vbCrLf, Form.TextBox1.Text)
+        Assert.EndsWith("b.mdx", MainForm.ToolStripStatusLabel1.Text)
+        Assert.Contains(vbCrLf & "A @2o3c8>>>c2" & vbCrLf, MainForm.TextBox1.Text)
     End Sub
 
     <Fact>
     Public Sub ReloadsTheFileUntilItIsRemoved()
         Convert(Mdx.NineTracks(Mdx.TrackB))
-        Form.FileToolStripMenuItem.PerformClick()
-        Assert.True(Form.ReloadToolStripMenuItem.Available)
+        MainForm.FileToolStripMenuItem.PerformClick()
+        Assert.True(MainForm.ReloadToolStripMenuItem.Available)
 
-        Form.CheckBox1.Checked = True
-        Form.ReloadToolStripMenuItem.PerformClick()
-        Dim reloaded As String = Form.TextBox1.Text
+        MainForm.CheckBox1.Checked = True
+        MainForm.ReloadToolStripMenuItem.PerformClick()
+        Dim reloaded As String = MainForm.TextBox1.Text
         Assert.Contains(vbCrLf & "A @2 o3c8 >>> c2 " & vbCrLf, reloaded)
 
-        IO.File.Delete(Form.ToolStripStatusLabel1.Text)
-        Form.ReloadToolStripMenuItem.PerformClick()
-        Assert.Equal(reloaded, Form.TextBox1.Text)
-        Form.FileToolStripMenuItem.PerformClick()
-        Assert.False(Form.ReloadToolStripMenuItem.Available)
+        IO.File.Delete(MainForm.ToolStripStatusLabel1.Text)
+        MainForm.ReloadToolStripMenuItem.PerformClick()
+        Assert.Equal(reloaded, MainForm.TextBox1.Text)
+        MainForm.FileToolStripMenuItem.PerformClick()
+        Assert.False(MainForm.ReloadToolStripMenuItem.Available)
     End Sub
 
     <Fact>
     Public Sub EditsTheMmlThroughTheEditMenu()
-        Form.TextBox1.Text = "abc def"
-        Form.TextBox1.Select(0, 3)
-        Form.EditToolStripMenuItem.PerformClick()
-        Assert.True(Form.CutToolStripMenuItem.Enabled And Form.CopyToolStripMenuItem.Enabled)
+        MainForm.TextBox1.Text = "abc def"
+        MainForm.TextBox1.Select(0, 3)
+        MainForm.EditToolStripMenuItem.PerformClick()
+        Assert.True(MainForm.CutToolStripMenuItem.Enabled And MainForm.CopyToolStripMenuItem.Enabled)
 
-        Form.CopyToolStripMenuItem.PerformClick()
-        Form.TextBox1.Select(4, 3)
-        Form.EditToolStripMenuItem.PerformClick()
-        Assert.True(Form.PasteToolStripMenuItem.Enabled)
-        Form.PasteToolStripMenuItem.PerformClick()
-        Assert.Equal("abc abc", Form.TextBox1.Text)
+        MainForm.CopyToolStripMenuItem.PerformClick()
+        MainForm.TextBox1.Select(4, 3)
+        MainForm.EditToolStripMenuItem.PerformClick()
+        Assert.True(MainForm.PasteToolStripMenuItem.Enabled)
+        MainForm.PasteToolStripMenuItem.PerformClick()
+        Assert.Equal("abc abc", MainForm.TextBox1.Text)
 
-        Form.TextBox1.Select(0, 4)
-        Form.CutToolStripMenuItem.PerformClick()
-        Assert.Equal("abc", Form.TextBox1.Text)
+        MainForm.TextBox1.Select(0, 4)
+        MainForm.CutToolStripMenuItem.PerformClick()
+        Assert.Equal("abc", MainForm.TextBox1.Text)
         Assert.Equal("abc ", Clipboard.GetText())
 
-        Form.TextBox1.Select(0, 0)
-        Form.EditToolStripMenuItem.PerformClick()
-        Assert.False(Form.CutToolStripMenuItem.Enabled Or Form.CopyToolStripMenuItem.Enabled)
-        Raise(Form.TextBox1, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.A))
-        Assert.Equal("abc", Form.TextBox1.SelectedText)
+        MainForm.TextBox1.Select(0, 0)
+        MainForm.EditToolStripMenuItem.PerformClick()
+        Assert.False(MainForm.CutToolStripMenuItem.Enabled Or MainForm.CopyToolStripMenuItem.Enabled)
+        Raise(MainForm.TextBox1, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.A))
+        Assert.Equal("abc", MainForm.TextBox1.SelectedText)
     End Sub
 
 End Class
