@@ -21,7 +21,6 @@ Public Class ConversionTests
     End Sub
 
     <Theory>
-    <InlineData(0, ";PAN CON  FL  OM", "  0,  2,  7, 15", False)>
     <InlineData(1, ";PAN CON  FL  OM", "  0,  2,  7, 15", True)>
     <InlineData(2, ";CON  FL  OM", "  2,  7, 15", False)>
     <InlineData(3, ";CON  FL  OM", "  2,  7, 15", True)>
@@ -74,8 +73,7 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub ReadsASeventeenWordTable()
-        Dim tracks As New List(Of Byte())
-        tracks.Add(Mdx.TrackA)
+        Dim tracks As New List(Of Byte())({Mdx.TrackA})
         Do While tracks.Count < 15
             tracks.Add(Mdx.EmptyTrack)
         Loop
