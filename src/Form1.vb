@@ -1446,6 +1446,7 @@ Public Class Form1
         ' "=" binds tighter than "And", so this reads as Ctrl held And key = A.
         If cfgControlAKey = (e.Control And e.KeyCode = Keys.A) Then
             TextBox1.SelectAll()
+            e.Handled = True
         End If
     End Sub
 

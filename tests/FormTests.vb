@@ -102,8 +102,11 @@ Public Class FormTests
         MainForm.TextBox1.Select(0, 0)
         MainForm.EditToolStripMenuItem.PerformClick()
         Assert.False(MainForm.CutToolStripMenuItem.Enabled Or MainForm.CopyToolStripMenuItem.Enabled)
-        Raise(MainForm.TextBox1, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.A))
-        Assert.Equal("abc", MainForm.TextBox1.SelectedText)
+        Dim mml As String = Convert(Mdx.NineTracks(Mdx.TrackA))
+        Dim ctrlA As New KeyEventArgs(Keys.Control Or Keys.A)
+        Raise(MainForm.TextBox1, "OnKeyDown", ctrlA)
+        Assert.True(ctrlA.Handled)
+        Assert.Equal(mml, MainForm.TextBox1.SelectedText)
     End Sub
 
 End Class
