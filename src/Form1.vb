@@ -14,7 +14,7 @@ Public Class Form1
     ''' </summary>
     Private Function FuncByte2Word(ByVal BigByte As Byte, ByVal SmallByte As Byte, Optional ByVal Signed As Boolean = False) As Integer
         If Signed Then
-            If BigByte > 128 Then
+            If BigByte >= 128 Then
                 BigByte = Not BigByte
                 SmallByte = Not SmallByte
                 FuncByte2Word = -(256 * BigByte + SmallByte + 1)
@@ -207,7 +207,6 @@ Public Class Form1
                 Case 0
                     FuncVolume = 85
             End Select
-            FuncVolume = num
             If FuncVolume > 127 Then FuncVolume = 127
             If FuncVolume < 0 Then FuncVolume = 0
         Else
@@ -1226,7 +1225,7 @@ Public Class Form1
                     prevNote = "/*keyondelay*/" & "/*" & MDXBin(i + 1) & "*/"
                     i = i + 2
                 Case &HEF  ': track-sync
-                    prevNote = "/*track-sync*/" & "/*" & TruckNum - 1 & "*/"
+                    prevNote = "/*track-sync*/" & "/*" & MDXBin(i + 1) & "*/"
                     i = i + 2
                 Case &HEE  'track-sync-wait
                     prevNote = "/*track-sync-wait*/"
