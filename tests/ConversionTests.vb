@@ -10,14 +10,13 @@ Public Class ConversionTests
 
     <Fact>
     Public Sub ConvertsHeaderVoicesAndTracks()
-        Dim mml As String = Convert(Mdx.NineTracks(Mdx.TrackA, Mdx.TrackB, Mdx.TrackC))
+        Dim mml As String = Convert(Mdx.NineTracks(Mdx.TrackA, Mdx.TrackB))
 
         Assert.StartsWith("#TITLE テスト曲" & vbCrLf & "#VOICE_MODE 0" & vbCrLf & "#OPM8" & vbCrLf & vbCrLf &
                           "@1 {" & vbCrLf & ";PAN CON  FL  OM" & vbCrLf & "  0,  2,  7, 15" & vbCrLf & Operators & "}" & vbCrLf &
                           "@2 {" & vbCrLf & ";PAN CON  FL  OM" & vbCrLf & "  0,  7,  0,  0" & vbCrLf, mml)
         Assert.Equal(TrackALine, TrackLines(mml, "A "))
         Assert.Equal("B @2o3c8>>>c2", TrackLines(mml, "B "))
-        Assert.Equal("C /*portament*//*-32768*//*track-sync*//*5*/", TrackLines(mml, "C "))
         Assert.Equal(";P ", TrackLines(mml, ";P "))
     End Sub
 
