@@ -85,11 +85,11 @@ Public Class Form1
     ''' This must use the same offset as FuncKeyCode2Note, or the relative &lt; and &gt; counts
     ''' would not match the notes printed.
     ''' </summary>
-    Private Function FuncKeyCode2Octarv(ByVal MdxKeyCode As Byte) As Byte
+    Private Function FuncKeyCode2Octave(ByVal MdxKeyCode As Byte) As Byte
         MdxKeyCode -= CByte(128)
 
         MdxKeyCode += CByte(3)
-        FuncKeyCode2Octarv = CByte(MdxKeyCode \ CByte(12))
+        FuncKeyCode2Octave = CByte(MdxKeyCode \ CByte(12))
     End Function
 
     ''' <summary>
@@ -285,7 +285,7 @@ Public Class Form1
         Loop
     End Function
 
-    Private Function IsRelativeVolue(ByVal intPointer As Integer, ByRef MdxBin() As Byte) As Boolean
+    Private Function IsRelativeVolume(ByVal intPointer As Integer, ByRef MdxBin() As Byte) As Boolean
         Select Case MdxBin(intPointer)
             Case &HF9, &HFA
                 Return True
@@ -850,7 +850,7 @@ Public Class Form1
 
 
     Private Function Bin2MML(ByRef MDXBin() As Byte, _
-                             ByVal Info As MDXInfo, ByVal TruckNum As Integer) As String
+                             ByVal Info As MDXInfo, ByVal TrackNum As Integer) As String
 
         '-----------------------------------------------------------------------
         '   MDXBinのトラック解析を行う
@@ -939,22 +939,22 @@ Public Class Form1
         If CheckBox6.Checked = True Then
             ' Choose is 1-based, so track 1 becomes A. Tracks 9 and up are wrapped in a comment
             ' block that is closed after the final "}".
-            str.Append(Choose(TruckNum, "A {", "B {", "C {", "D {", "E {", "F {", "G {", "H {", _
+            str.Append(Choose(TrackNum, "A {", "B {", "C {", "D {", "E {", "F {", "G {", "H {", _
                        "/*P {", "/*Q {", "/*R {", "/*S {", "/*T {", "/*U {", "/*V {", "/*W {") & vbCrLf)
             strLine = ""
         End If
 
-        i = Info.StartAdrs(TruckNum)
+        i = Info.StartAdrs(TrackNum)
         ' A track's end is the start address of the next track. The last real track ends at the
         ' dummy entry, which is the start of the voice data. F1 or an unrecognised command byte
         ' leaves the loop early.
-        Do While i <= Info.StartAdrs(TruckNum + 1)
+        Do While i <= Info.StartAdrs(TrackNum + 1)
 
             '行の初期化
             prevNote = ""
 
             'ループ処理
-            If i = Info.LoopAdrs(TruckNum) Then
+            If i = Info.LoopAdrs(TrackNum) Then
                 ' Playback jumps back to this address from the end of the track. Resetting
                 ' ToneSerial makes the first note after L carry an absolute octave.
                 strLine = strLine & Separator & CapitalRev("L", CapitalRevFlag)
@@ -985,12 +985,12 @@ Public Class Form1
                     '音が音符の場合
                     'オクターブ変更MMLを作成
 
-                    If TruckNum < 9 Then
+                    If TrackNum < 9 Then
                         If ToneSerial > 10 Then   '最初
-                            ToneSerial = FuncKeyCode2Octarv(MDXBin(i))
+                            ToneSerial = FuncKeyCode2Octave(MDXBin(i))
                             prevNote = FuncKeyCode2Note(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                         Else
-                            ToneSerial = ToneSerial - FuncKeyCode2Octarv(MDXBin(i))
+                            ToneSerial = ToneSerial - FuncKeyCode2Octave(MDXBin(i))
                             If CheckBox2.Checked Then ToneSerial = -ToneSerial
                             Select Case ToneSerial
                                 Case 0
@@ -1000,7 +1000,7 @@ Public Class Form1
                                 Case Is > 0
                                     prevNote = StrDup(Math.Abs(ToneSerial), "<") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                             End Select
-                            ToneSerial = FuncKeyCode2Octarv(MDXBin(i))
+                            ToneSerial = FuncKeyCode2Octave(MDXBin(i))
                         End If
 
 
@@ -1048,14 +1048,14 @@ Public Class Form1
                     End If
 
                     If ToneSerial > 10 Then   '最初
-                        ToneSerial = FuncKeyCode2Octarv(MDXBin(i))
+                        ToneSerial = FuncKeyCode2Octave(MDXBin(i))
                         prevNote = FuncKeyCode2Note(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                     Else
                         ' The previous octave minus the new octave gives a count of "<" or ">"
                         ' marks. For example, going from o4 to o5 gives 4 - 5 = -1, which is one
                         ' ">". #OCTA_X (CheckBox2) flips the sign, so the meaning of < and > swaps
                         ' as well.
-                        ToneSerial = ToneSerial - FuncKeyCode2Octarv(MDXBin(i))
+                        ToneSerial = ToneSerial - FuncKeyCode2Octave(MDXBin(i))
                         If CheckBox2.Checked Then ToneSerial = -ToneSerial
                         Select Case ToneSerial
                             Case 0
@@ -1065,7 +1065,7 @@ Public Class Form1
                             Case Is > 0
                                 prevNote = StrDup(Math.Abs(ToneSerial), "<") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                         End Select
-                        ToneSerial = FuncKeyCode2Octarv(MDXBin(i))
+                        ToneSerial = FuncKeyCode2Octave(MDXBin(i))
                     End If
 
                     If CheckBox3.Checked Then
@@ -1231,7 +1231,7 @@ Public Class Form1
                     prevNote = "/*track-sync-wait*/"
                     i = i + 1
                 Case &HED
-                    Select Case TruckNum
+                    Select Case TrackNum
                         Case 0 To 8
                             Select Case MDXBin(i + 1) And &H80
                                 Case &H80
@@ -1417,7 +1417,7 @@ Public Class Form1
                     Else
                         ' Without the brace form every wrapped line repeats the track letter.
                         ' Tracks 9 and up get ";" so the line is a comment.
-                        str.Append(Choose(TruckNum, "A ", "B ", "C ", "D ", "E ", "F ", "G ", "H ", ";P ", ";Q ", ";R ", ";S ", ";T ", ";U ", ";V ", ";W ") & strLine & vbCrLf)
+                        str.Append(Choose(TrackNum, "A ", "B ", "C ", "D ", "E ", "F ", "G ", "H ", ";P ", ";Q ", ";R ", ";S ", ";T ", ";U ", ";V ", ";W ") & strLine & vbCrLf)
                     End If
                     strLine = ""
                 End If
@@ -1429,9 +1429,9 @@ Public Class Form1
 
         If CheckBox6.Checked = True Then
             str.Append(strLine & "}" & vbCrLf)
-            If TruckNum > 8 Then str.Append("*/" & vbCrLf)
+            If TrackNum > 8 Then str.Append("*/" & vbCrLf)
         Else
-            str.Append(Choose(TruckNum, "A ", "B ", "C ", "D ", "E ", "F ", "G ", "H ", ";P ", ";Q ", ";R ", ";S ", ";T ", ";U ", ";V ", ";W ") & strLine & vbCrLf)
+            str.Append(Choose(TrackNum, "A ", "B ", "C ", "D ", "E ", "F ", "G ", "H ", ";P ", ";Q ", ";R ", ";S ", ";T ", ";U ", ";V ", ";W ") & strLine & vbCrLf)
 
             strLine = ""
         End If
