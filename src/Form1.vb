@@ -95,13 +95,13 @@ Public Class Form1
     ''' <summary>
     ''' This right-aligns a 0–255 value to three characters so the columns line up.
     ''' </summary>
-    Private Function FuncStrNum2(ByVal str As Byte) As String
-        If str > 99 Then
-            FuncStrNum2 = CStr(str)
-        ElseIf str > 9 Then
-            FuncStrNum2 = " " & CStr(str)
+    Private Function FuncStrNum2(ByVal num As Byte) As String
+        If num > 99 Then
+            FuncStrNum2 = CStr(num)
+        ElseIf num > 9 Then
+            FuncStrNum2 = " " & CStr(num)
         Else
-            FuncStrNum2 = "  " & CStr(str)
+            FuncStrNum2 = "  " & CStr(num)
         End If
     End Function
 
@@ -624,7 +624,7 @@ Public Class Form1
     End Sub
 
     Private Sub SubOutputTone(ByVal tone() As OpmTone)
-        Dim toneNum, toneCount As Integer
+        Dim opNum, toneCount As Integer
         Dim str As New System.Text.StringBuilder
 
         For toneCount = 0 To UBound(tone)
@@ -670,18 +670,18 @@ Public Class Form1
                 End Select
 
                 str.Append(";AR  DR  SR  RR  SL  TL  KS MUL DT1 DT2 AME" & vbCrLf)
-                For toneNum = 0 To 3
-                    str.Append(FuncStrNum2(.AR(toneNum)) & "," & _
-                               FuncStrNum2(.DR(toneNum)) & "," & _
-                               FuncStrNum2(.SR(toneNum)) & "," & _
-                               FuncStrNum2(.RR(toneNum)) & "," & _
-                               FuncStrNum2(.SL(toneNum)) & "," & _
-                               FuncStrNum2(.TL(toneNum)) & "," & _
-                               FuncStrNum2(.KS(toneNum)) & "," & _
-                               FuncStrNum2(.MUL(toneNum)) & "," & _
-                               FuncStrNum2(.DT1(toneNum)) & "," & _
-                               FuncStrNum2(.DT2(toneNum)) & "," & _
-                               FuncStrNum2(.AME(toneNum)) & vbCrLf)
+                For opNum = 0 To 3
+                    str.Append(FuncStrNum2(.AR(opNum)) & "," & _
+                               FuncStrNum2(.DR(opNum)) & "," & _
+                               FuncStrNum2(.SR(opNum)) & "," & _
+                               FuncStrNum2(.RR(opNum)) & "," & _
+                               FuncStrNum2(.SL(opNum)) & "," & _
+                               FuncStrNum2(.TL(opNum)) & "," & _
+                               FuncStrNum2(.KS(opNum)) & "," & _
+                               FuncStrNum2(.MUL(opNum)) & "," & _
+                               FuncStrNum2(.DT1(opNum)) & "," & _
+                               FuncStrNum2(.DT2(opNum)) & "," & _
+                               FuncStrNum2(.AME(opNum)) & vbCrLf)
                 Next
 
                 Select Case CInt(ComboBox1.Text)
@@ -882,7 +882,7 @@ Public Class Form1
         Dim CapitalRevFlag As Boolean 'CAPITAL_REVを有効にする
 
         Dim tempLeng As Integer
-        Dim ToneSerial As Integer
+        Dim PrevOctave As Integer
         Dim Len_pos() As Integer
         Dim A_Tune_D As Integer
         ReDim Len_pos(0)
@@ -902,7 +902,7 @@ Public Class Form1
         Dim LineLen As Integer = 78
         Dim Separator As String        '区切り文字
 
-        Dim ToneVolume, KeyOnDelay As Byte
+        Dim ToneNumber, KeyOnDelay As Byte
         Dim HA_pmd As Integer
         Dim HA_amd As Integer
 
@@ -916,7 +916,7 @@ Public Class Form1
         ' octave instead of < or >. The value is put back to 255 after @, [, ], / and at the L
         ' loop point, because the playing octave can no longer be followed in a straight line from
         ' there.
-        ToneSerial = 255
+        PrevOctave = 255
         TieAgainFlg = False
         EffectFlag = 0
         TieFlg = False
@@ -956,9 +956,9 @@ Public Class Form1
             'ループ処理
             If i = Info.LoopAdrs(TrackNum) Then
                 ' Playback jumps back to this address from the end of the track. Resetting
-                ' ToneSerial makes the first note after L carry an absolute octave.
+                ' PrevOctave makes the first note after L carry an absolute octave.
                 strLine = strLine & Separator & CapitalRev("L", CapitalRevFlag)
-                ToneSerial = 255
+                PrevOctave = 255
             End If
 
             Select Case MDXBin(i)
@@ -986,21 +986,21 @@ Public Class Form1
                     'オクターブ変更MMLを作成
 
                     If TrackNum < 9 Then
-                        If ToneSerial > 10 Then   '最初
-                            ToneSerial = FuncKeyCode2Octave(MDXBin(i))
+                        If PrevOctave > 10 Then   '最初
+                            PrevOctave = FuncKeyCode2Octave(MDXBin(i))
                             prevNote = FuncKeyCode2Note(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                         Else
-                            ToneSerial = ToneSerial - FuncKeyCode2Octave(MDXBin(i))
-                            If CheckBox2.Checked Then ToneSerial = -ToneSerial
-                            Select Case ToneSerial
+                            PrevOctave = PrevOctave - FuncKeyCode2Octave(MDXBin(i))
+                            If CheckBox2.Checked Then PrevOctave = -PrevOctave
+                            Select Case PrevOctave
                                 Case 0
                                     prevNote = FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                                 Case Is < 0
-                                    prevNote = StrDup(Math.Abs(ToneSerial), ">") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
+                                    prevNote = StrDup(Math.Abs(PrevOctave), ">") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                                 Case Is > 0
-                                    prevNote = StrDup(Math.Abs(ToneSerial), "<") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
+                                    prevNote = StrDup(Math.Abs(PrevOctave), "<") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                             End Select
-                            ToneSerial = FuncKeyCode2Octave(MDXBin(i))
+                            PrevOctave = FuncKeyCode2Octave(MDXBin(i))
                         End If
 
 
@@ -1047,25 +1047,25 @@ Public Class Form1
 
                     End If
 
-                    If ToneSerial > 10 Then   '最初
-                        ToneSerial = FuncKeyCode2Octave(MDXBin(i))
+                    If PrevOctave > 10 Then   '最初
+                        PrevOctave = FuncKeyCode2Octave(MDXBin(i))
                         prevNote = FuncKeyCode2Note(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                     Else
                         ' The previous octave minus the new octave gives a count of "<" or ">"
                         ' marks. For example, going from o4 to o5 gives 4 - 5 = -1, which is one
                         ' ">". #OCTA_X (CheckBox2) flips the sign, so the meaning of < and > swaps
                         ' as well.
-                        ToneSerial = ToneSerial - FuncKeyCode2Octave(MDXBin(i))
-                        If CheckBox2.Checked Then ToneSerial = -ToneSerial
-                        Select Case ToneSerial
+                        PrevOctave = PrevOctave - FuncKeyCode2Octave(MDXBin(i))
+                        If CheckBox2.Checked Then PrevOctave = -PrevOctave
+                        Select Case PrevOctave
                             Case 0
                                 prevNote = FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                             Case Is < 0
-                                prevNote = StrDup(Math.Abs(ToneSerial), ">") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
+                                prevNote = StrDup(Math.Abs(PrevOctave), ">") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                             Case Is > 0
-                                prevNote = StrDup(Math.Abs(ToneSerial), "<") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
+                                prevNote = StrDup(Math.Abs(PrevOctave), "<") & Separator & FuncKeyCode2NoteOnly(MDXBin(i)) & FuncToneLength(MDXBin(i + 1) + 1)
                         End Select
-                        ToneSerial = FuncKeyCode2Octave(MDXBin(i))
+                        PrevOctave = FuncKeyCode2Octave(MDXBin(i))
                     End If
 
                     If CheckBox3.Checked Then
@@ -1095,8 +1095,8 @@ Public Class Form1
 
                 Case &HFD
                     prevNote = "@" & MDXBin(i + 1)
-                    ToneVolume = MDXBin(i + 1)
-                    ToneSerial = 255
+                    ToneNumber = MDXBin(i + 1)
+                    PrevOctave = 255
 
                     i = i + 2
 
@@ -1171,20 +1171,20 @@ Public Class Form1
                     prevNote = "["
                     Loop_cnt = Loop_cnt + 1
                     prevNote = prevNote & MDXBin(i + 1)
-                    ToneSerial = 255
+                    PrevOctave = 255
                     ' The count byte is followed by two more operand bytes, so the command is 3
                     ' bytes long, the same as F5 and F4.
                     i = i + 3
 
                 Case &HF5  '「ループ終了」
                     prevNote = "]"
-                    ToneSerial = 255
+                    PrevOctave = 255
                     Loop_cnt = Loop_cnt - 1
                     i = i + 3
 
                 Case &HF4  '「ループ脱出」
                     prevNote = "/"
-                    ToneSerial = 255
+                    PrevOctave = 255
                     i = i + 3
 
                 Case &HF3  ':D 指定
@@ -1375,8 +1375,8 @@ Public Class Form1
 
                     ' Each distinct LFO string is collected once per current voice number, which
                     ' is taken from the last @ command.
-                    If InStr(LmaxArray(ToneVolume), prevNote) = 0 Then
-                        LmaxArray(ToneVolume) = LmaxArray(ToneVolume) & " " & prevNote
+                    If InStr(LmaxArray(ToneNumber), prevNote) = 0 Then
+                        LmaxArray(ToneNumber) = LmaxArray(ToneNumber) & " " & prevNote
                     End If
                     i = i + 1
 
