@@ -32,7 +32,6 @@ Public Class Form1
     ''' which gives "o0d+". A7h becomes 39, plus 3 is 42, which gives "o3f+".
     ''' </summary>
     Private Function FuncKeyCode2Note(ByVal MdxKeyCode As Byte, Optional ByVal CMode As Boolean = False) As String
-        Const CMode_false = True
         Dim CmdDoremi As Byte
         Dim NumOctave As Byte
 
@@ -49,7 +48,7 @@ Public Class Form1
 
             FuncKeyCode2Note = CStr("o" & NumOctave) & Choose(CmdDoremi + 1, "c", "c+", "d", "d+", "e", "f", "f+", "g", "g+", "a", "a+", "b")
 
-        ElseIf CMode = CMode_false Then
+        ElseIf CMode = True Then
 
             ' CMode True returns the raw key 0–95 as "n", without the +3 shift.
             FuncKeyCode2Note = "n" & CStr(MdxKeyCode)
@@ -59,7 +58,6 @@ Public Class Form1
     End Function
 
     Private Function FuncKeyCode2NoteOnly(ByVal MdxKeyCode As Byte, Optional ByVal CMode As Boolean = False) As String
-        Const CMode_false = True
         Dim CmdDoremi As Byte
 
         'キーコードが音名を表さない場合は、強制的に音名に製造する
@@ -73,7 +71,7 @@ Public Class Form1
 
             FuncKeyCode2NoteOnly = CStr(Choose(CmdDoremi + 1, "c", "c+", "d", "d+", "e", "f", "f+", "g", "g+", "a", "a+", "b"))
 
-        ElseIf CMode = CMode_false Then
+        ElseIf CMode = True Then
 
             FuncKeyCode2NoteOnly = CStr(MdxKeyCode)
 
@@ -299,8 +297,7 @@ Public Class Form1
     ''' value is only ever True.
     ''' </summary>
     Private Function FuncBinaryLoad(ByVal FileName As String, ByRef ByteCode() As Byte) As Boolean
-        Dim data As Byte() = System.IO.File.ReadAllBytes(FileName)
-        ByteCode = data
+        ByteCode = System.IO.File.ReadAllBytes(FileName)
         Return True
     End Function
 
@@ -358,7 +355,7 @@ Public Class Form1
     End Function
     Private Function FuncConvertMain(ByRef MdxBin() As Byte) As Boolean
 
-        Dim i, j As Integer
+        Dim i As Integer
         TextBox1.Text = ""
 
 
@@ -518,7 +515,7 @@ Public Class Form1
         '       GCC ver 2.6ベース
         '-----------------------------------------------------------------------
 
-        Dim i, TmpPointer, NumTone As Integer
+        Dim TmpPointer, NumTone As Integer
         Dim ToneTmp(0) As OpmTone
 
         NumTone = 0
@@ -812,7 +809,6 @@ Public Class Form1
 
     Private Sub PasteToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteToolStripMenuItem.Click
         If Clipboard.ContainsText Then
-            Dim str As String = TextBox1.SelectedText
             TextBox1.SelectedText = Clipboard.GetText()
         End If
     End Sub
@@ -860,13 +856,6 @@ Public Class Form1
         Bin2MML = ""
 
         '----------------------------------------------------------------
-        ' 定数宣言
-        '----------------------------------------------------------------
-
-        Const CMode_false = True
-
-
-        '----------------------------------------------------------------
         ' 変数宣言
         '----------------------------------------------------------------
 
@@ -877,32 +866,25 @@ Public Class Form1
         Dim prevNote As String = ""
 
         Dim NumBlank As Boolean
-        Dim LastNoteLine As String = ""
 
         Dim CapitalRevFlag As Boolean 'CAPITAL_REVを有効にする
 
         Dim tempLeng As Integer
         Dim PrevOctave As Integer
-        Dim Len_pos() As Integer
         Dim A_Tune_D As Integer
-        ReDim Len_pos(0)
 
-        Dim VoiceMode As Integer
         Dim Loop_cnt As Integer                '２重ループのカウンタ値
-        Dim Lmax_posPointer As Integer            '*頭よりマキシマム音長の発生した位置までのアドレス
-        Dim Lmax(17) As Integer
 
         Dim LmaxArray(255) As String
         Dim TieFlg As Boolean
         Dim TieAgainFlg As Boolean
         Dim LenNo As Integer
-        Dim MdxKeyCode As Byte
         Dim EffectFlag As Byte
 
         Dim LineLen As Integer = 78
         Dim Separator As String        '区切り文字
 
-        Dim ToneNumber, KeyOnDelay As Byte
+        Dim ToneNumber As Byte
         Dim HA_pmd As Integer
         Dim HA_amd As Integer
 
@@ -1440,10 +1422,8 @@ Public Class Form1
     End Function
 
     Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
-        Const cfgControlAKey As Boolean = True
-
         ' "=" binds tighter than "And", so this reads as Ctrl held And key = A.
-        If cfgControlAKey = (e.Control And e.KeyCode = Keys.A) Then
+        If e.Control And e.KeyCode = Keys.A Then
             TextBox1.SelectAll()
             e.Handled = True
         End If
