@@ -43,10 +43,10 @@ Public Class Form1
 
             MdxKeyCode += CByte(3)
 
-            NumOctave = CByte(MdxKeyCode \ CByte(12))
-            CmdDoremi = CByte(MdxKeyCode Mod CByte(12))
+            NumOctave = MdxKeyCode \ CByte(12)
+            CmdDoremi = MdxKeyCode Mod CByte(12)
 
-            FuncKeyCode2Note = CStr("o" & NumOctave) & Choose(CmdDoremi + 1, "c", "c+", "d", "d+", "e", "f", "f+", "g", "g+", "a", "a+", "b")
+            FuncKeyCode2Note = "o" & NumOctave & Choose(CmdDoremi + 1, "c", "c+", "d", "d+", "e", "f", "f+", "g", "g+", "a", "a+", "b")
 
         ElseIf CMode = True Then
 
@@ -67,7 +67,7 @@ Public Class Form1
 
             MdxKeyCode += CByte(3)
 
-            CmdDoremi = CByte(MdxKeyCode Mod CByte(12))
+            CmdDoremi = MdxKeyCode Mod CByte(12)
 
             FuncKeyCode2NoteOnly = CStr(Choose(CmdDoremi + 1, "c", "c+", "d", "d+", "e", "f", "f+", "g", "g+", "a", "a+", "b"))
 
@@ -87,7 +87,7 @@ Public Class Form1
         MdxKeyCode -= CByte(128)
 
         MdxKeyCode += CByte(3)
-        FuncKeyCode2Octave = CByte(MdxKeyCode \ CByte(12))
+        FuncKeyCode2Octave = MdxKeyCode \ CByte(12)
     End Function
 
     ''' <summary>
@@ -1349,8 +1349,8 @@ Public Class Form1
                             ' nibble).
                             prevNote = "HL" & (MDXBin(i) And 3) & "," & MDXBin(i + 1) & "," & (MDXBin(i + 2) And &H7F) & "," & (MDXBin(i + 3) And &H7F) & Separator & "HP" & MDXBin(i + 4) \ 16 & Separator & "HA" & (MDXBin(i + 4) And 15)
 
-                            HA_pmd = CByte((MDXBin(i + 4) \ 16))
-                            HA_amd = CByte(MDXBin(i + 4) And 15)
+                            HA_pmd = MDXBin(i + 4) \ 16
+                            HA_amd = MDXBin(i + 4) And 15
 
                             i = i + 4
                     End Select
